@@ -14,6 +14,7 @@ Module MTimeCheck
     Private Declare Function sShowCountDownDialog Lib "btm64si.dll" (ByVal szProgramID As String, ByVal sMode As String) As Boolean
     Private Declare Function swRegularLicenseCheck2 Lib "btm64si.dll" (ByVal szProgramID As String) As Boolean
     Private Declare Function sEnviromentInitialize Lib "btm64si.dll" (ByVal szProgramID As String, ByVal szTrialOnly As String, ByVal szTarget As String, ByVal szUseDay As String) As Boolean
+    Private Declare Function sLicenseReturn Lib "btm64si.dll" (ByVal szProgramID As String) As Boolean
 
     ''' <summary>
     ''' Returns False on any failed check or exception. Otherwise it returns True, or the
@@ -129,6 +130,35 @@ Module MTimeCheck
         ' next gives Days = 1.
         Return (CDate(Format(My.Computer.Clock.LocalTime, "yyyy'/'MM'/'dd HH':'mm':'ss")) - lastCheckdate.Date).Days > 0
     End Function
+
+    ''' <summary>
+    ''' 残日数表示: the library's countdown dialog shows the licence's remaining days.
+    ''' </summary>
+    Public Sub Lkcheck()
+        Try
+            If sEnviromentInitialize(PROGRAM_ID, FLAG_TRIAL, SW_TERGET_VERSION, TRIAL_DURATION) AndAlso
+                sShowCountDownDialog(PROGRAM_ID, "0") Then
+                Return
+            End If
+        Catch
+        End Try
+        MsgBox("ライセンスの取得ができないため残日数を表示できません。", vbExclamation, "ＣＡＤ便利ツール")
+    End Sub
+
+    ''' <summary>
+    ''' ライセンス返却: returns the licence through the library.
+    ''' </summary>
+    Public Sub Henkyaku()
+        Try
+            If sEnviromentInitialize(PROGRAM_ID, FLAG_TRIAL, SW_TERGET_VERSION, TRIAL_DURATION) AndAlso
+                sLicenseReturn(PROGRAM_ID) Then
+                MsgBox("ライセンスを返却しました。", vbInformation, "ＣＡＤ便利ツール")
+                Return
+            End If
+        Catch
+        End Try
+        MsgBox("ライセンスの返却ができませんでした。", vbExclamation, "ＣＡＤ便利ツール")
+    End Sub
 
     ''' <summary>
     ''' This is the fallback when "01" or "03" is missing. It is parsed with the current

@@ -767,14 +767,14 @@ L0:
         G_UNIIDX = G_UNIIDX - UNDEF_TYPE_IDX
 
         ' Quantity merging runs only when some column is NUM and there is more than the top slot.
-        ' This row's Unique field and level are compared with rows from index 0 up. On the first
-        ' match subSetNum adds one to that row's count and blanks this row. Slots not yet filled
-        ' are Nothing, which equals "" here, so they are skipped.
+        ' This row's Unique field and level are compared with the rows read before it. On the
+        ' first match subSetNum adds one to that row's count and blanks this row. Rows already
+        ' merged are "", so they are skipped.
         If G_NUMFLAG = True And UBound(G_OUTDATA) <> 0 Then  '数量処理
             '同一名称チェック
             strSpOutdata2 = Split(G_OUTDATA(intIdx), "??")
 
-            For cnt2 = 0 To UBound(G_OUTDATA) - 1
+            For cnt2 = 0 To intIdx - 1
                 If G_OUTDATA(cnt2) = "" Then
                 Else
 
