@@ -32,6 +32,7 @@ Public MustInherit Class AddinTest
 
     ''' <summary>What EditProperty does once the licence is granted, up to the grid shown.</summary>
     Protected Function Open(ByVal docName As String) As MainForm
+        If Form IsNot Nothing Then Form.Dispose()
         App = New SldWorks()
         Ckit.swApplication = App
         App.ActiveDoc = App.OpenDoc6(Path.Combine(Folder, docName), 0, 1, "", 0, 0)
@@ -77,6 +78,7 @@ Public Class Dialogs
     Public ReadOnly Seen As New List(Of String)
     Private ReadOnly replies As New Queue(Of Object)
     Private ReadOnly timer As New Timer With {.Interval = 100}
+    Private ReadOnly busy As New HashSet(Of Form)
 
     Public Sub New(ByVal ParamArray replies() As Object)
         For Each reply In replies
@@ -87,7 +89,7 @@ Public Class Dialogs
     End Sub
 
     Private Sub Answer(sender As Object, e As EventArgs)
-        For Each dialog In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Modal AndAlso f.Visible).ToList()
+        For Each dialog In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Modal AndAlso f.Visible AndAlso Not busy.Contains(f)).ToList()
             Dim reply As Object = If(replies.Count > 0, replies.Dequeue(), "OK")
             Dim buttons = dialog.Controls.OfType(Of Button)().ToList()
             If dialog.GetType().Name = "MessageBoxForm" Then
@@ -96,7 +98,9 @@ Public Class Dialogs
                 If button Is Nothing Then button = buttons.First()
                 button.PerformClick()
             ElseIf TypeOf reply Is Action(Of Form) Then
+                busy.Add(dialog)
                 CType(reply, Action(Of Form))(dialog)
+                busy.Remove(dialog)
             Else
                 dialog.Controls.OfType(Of ComboBox)().First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = CStr(reply)
                 buttons.First(Function(b) b.Text = "Save" OrElse b.Text = "Open").PerformClick()

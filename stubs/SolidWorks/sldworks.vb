@@ -338,7 +338,9 @@ Namespace SolidWorks.Interop.sldworks
             If children Is Nothing Then
                 Dim prefix As String = If(Name = "", "", Name & "/")
                 children = (From e In doc.ComponentEntries
-                            Let child = New Component2(doc.OpenChild(e("File")), prefix & e("Name"), If(e.ContainsKey("Configuration"), e("Configuration"), ""), e)
+                            Let childDoc = doc.OpenChild(e("File"))
+                            Let config = If(e.ContainsKey("Configuration"), e("Configuration"), childDoc.ConfigurationManager.ActiveConfiguration.Name)
+                            Let child = New Component2(childDoc, prefix & e("Name"), config, e)
                             Order By child.Name Select CObj(child)).ToArray()
             End If
             Return children
