@@ -79,6 +79,7 @@ Public Class Dialogs
     Private ReadOnly replies As New Queue(Of Object)
     Private ReadOnly timer As New Timer With {.Interval = 100}
     Private ReadOnly busy As New HashSet(Of Form)
+    Private failure As Exception
 
     Public Sub New(ByVal ParamArray replies() As Object)
         For Each reply In replies
@@ -98,9 +99,17 @@ Public Class Dialogs
                 If button Is Nothing Then button = buttons.First()
                 button.PerformClick()
             ElseIf TypeOf reply Is Action(Of Form) Then
+                ' Run outside the tick, so that the timer answers the dialogs the action opens.
                 busy.Add(dialog)
-                CType(reply, Action(Of Form))(dialog)
-                busy.Remove(dialog)
+                dialog.BeginInvoke(New MethodInvoker(Sub()
+                                                         Try
+                                                             CType(reply, Action(Of Form))(dialog)
+                                                         Catch ex As Exception
+                                                             failure = ex
+                                                             dialog.Close()
+                                                         End Try
+                                                         busy.Remove(dialog)
+                                                     End Sub))
             Else
                 dialog.Controls.OfType(Of ComboBox)().First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = CStr(reply)
                 buttons.First(Function(b) b.Text = "Save" OrElse b.Text = "Open").PerformClick()
@@ -108,7 +117,9 @@ Public Class Dialogs
         Next
     End Sub
 
+    ''' <summary>Stops answering; an assertion or error of an action is raised here.</summary>
     Public Sub Dispose() Implements IDisposable.Dispose
         timer.Dispose()
+        If failure IsNot Nothing Then Throw New Exception("A dialog action failed", failure)
     End Sub
 End Class
