@@ -163,8 +163,8 @@ Public Class MainForm
             Dim swCustPropMgrConf As CustomPropertyManager
             swCustPropMgrConf = pDoc.Extension.CustomPropertyManager(strTarget)
 
-            ' Deletion clears the file-level properties and the active configuration's properties,
-            ' not the configuration named in cell 5.
+            ' Deletion clears the file-level properties and the properties of the configuration
+            ' named in cell 5.
             If CheckBoxDeletePropertyWhenReflesh.Checked Then
                 Dim propertyNamesArray = CType(swCustPropMgr.GetNames, String())
                 If propertyNamesArray IsNot Nothing Then
@@ -173,11 +173,10 @@ Public Class MainForm
                         Dim ok As Boolean = (lgRet1 <> swCustomInfoType_e.swCustomInfoUnknown)
                     Next
                 End If
-                Dim swCustPropMgrConfActive As CustomPropertyManager = pDoc.ConfigurationManager.ActiveConfiguration.CustomPropertyManager
-                propertyNamesArray = CType(swCustPropMgrConfActive.GetNames, String())
+                propertyNamesArray = CType(swCustPropMgrConf.GetNames, String())
                 If propertyNamesArray IsNot Nothing Then
                     For Each propertyName In propertyNamesArray
-                        Dim lgRet1 = swCustPropMgrConfActive.Delete2(propertyName)
+                        Dim lgRet1 = swCustPropMgrConf.Delete2(propertyName)
                         Dim ok As Boolean = (lgRet1 <> swCustomInfoType_e.swCustomInfoUnknown)
                     Next
                 End If
@@ -208,15 +207,15 @@ Public Class MainForm
                 End If
                 If bFlgOK Then
                     If UCase(strSpINI_CompAtt(3)) = "C" Then
-                        lgRet = swCustPropMgrConf.Add3(CStr(strValue), swCustomInfoType_e.swCustomInfoText, targetCellValue, 1)
+                        lgRet = lgRet Or swCustPropMgrConf.Add3(CStr(strValue), swCustomInfoType_e.swCustomInfoText, targetCellValue, 1)
                     Else
-                        lgRet = swCustPropMgr.Add3(CStr(strValue), swCustomInfoType_e.swCustomInfoText, targetCellValue, 1)
+                        lgRet = lgRet Or swCustPropMgr.Add3(CStr(strValue), swCustomInfoType_e.swCustomInfoText, targetCellValue, 1)
                     End If
                     If Not pDoc.GetSaveFlag Then pDoc.SetSaveFlag()
                 End If
             Next GD
 
-            ' Only the result of the last Add3 call is checked. If no Add3 ran, lgRet is still 0
+            ' Any Add3 call that failed leaves lgRet non-zero. If no Add3 ran, lgRet is still 0
             ' and the function returns True.
             If lgRet <> 0 Then
                 Return False
@@ -322,7 +321,11 @@ Public Class MainForm
                     ' (1, 2, …), so each line has as many fields as the header.
                     For Each cell As DataGridViewCell In row.Cells.Cast(Of DataGridViewCell)().Skip(2)
                         If cell.OwningColumn.Visible OrElse cell.OwningColumn.HeaderText = "ファイル名" OrElse cell.OwningColumn.HeaderText = "ｺﾝﾌｨｷﾞｭﾚｰｼｮﾝ名" Then
-                            visibleCells.Add(If(cell.Value IsNot Nothing, cell.Value.ToString(), ""))
+                            Dim text As String = If(cell.Value IsNot Nothing, cell.Value.ToString(), "")
+                            ' A value holding a comma or a double quote is quoted, its quotes
+                            ' doubled, as the CSV import reads it.
+                            If text.Contains(",") OrElse text.Contains("""") Then text = """" & text.Replace("""", """""") & """"
+                            visibleCells.Add(text)
                         End If
                     Next
 
@@ -350,7 +353,8 @@ Public Class MainForm
             Dim keyIndex As Integer
             Dim headerText As String
 
-            Using swReader = New StreamReader(csvPath, New UTF8Encoding(False))
+            ' Shared for writing, so a CSV file that another program holds open can still be read.
+            Using swReader = New StreamReader(New FileStream(csvPath, FileMode.Open, FileAccess.Read, FileShare.ReadWrite), New UTF8Encoding(False))
 
                 strLine = swReader.ReadLine()
                 ' ReadLine returns Nothing on an empty file, and Nothing = "" is True in VB, so
@@ -474,11 +478,11 @@ Public Class MainForm
 
 
                         If G_INI_CSVIN_KEY <> "" Then
-                            For c = 0 To UBound(strTarget)
-                                If InStr(strTarget(c), "???") > 0 Then
-                                    strSp = Replace(strTarget(c), "???", ",")
+                            For c = 0 To UBound(csvHeaderArray)
+                                If InStr(csvHeaderArray(c), "???") > 0 Then
+                                    strSp = Replace(csvHeaderArray(c), "???", ",")
                                 Else
-                                    strSp = strTarget(c)
+                                    strSp = csvHeaderArray(c)
                                 End If
                                 If G_INI_CSVIN_KEY = strSp Then
                                     keyIndex = c
@@ -568,7 +572,8 @@ Public Class MainForm
 
     ''' <summary>
     ''' Decides whether a CSV data row belongs to a grid row, using the key mode in
-    ''' G_INI_CSVIN_TYPE. Rows too short to hold the key field never match.
+    ''' G_INI_CSVIN_TYPE. Rows too short to hold the key field never match, nor does any row
+    ''' when the custom key's CSV column maps to no grid column.
     ''' </summary>
     Private Function MatchDataGridViewRow(keyIndex As Integer, csvDataRowArray() As String, targetColumnIndexs() As Integer, dataGridViewRow As DataGridViewRow, csvHeaderArray As Object) As Boolean
         Const CSVIN_TYPE_FILE_NAME = "0"
@@ -594,7 +599,7 @@ Public Class MainForm
                 End If
             Case CSVIN_TYPE_CUSTOM_KEY
                 If keyIndex > UBound(csvDataRowArray) OrElse
-                        keyIndex > UBound(targetColumnIndexs) Then
+                        keyIndex > UBound(targetColumnIndexs) OrElse targetColumnIndexs(keyIndex) = -1 Then
                     Return False
                 Else
                     ' The custom key compares the trimmed CSV value with the grid cell that the

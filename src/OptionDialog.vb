@@ -46,6 +46,8 @@ Public Class OptionDialog
     End Sub
 
     Private Sub AddItemToHashSet(ByVal fieldItems As HashSet(Of String), ByVal model As ModelDoc2, ByVal configName As String)
+        ' A component whose document is not loaded has no properties to offer.
+        If model Is Nothing Then Exit Sub
         ' Custom properties
         Dim cusPrpMgr As CustomPropertyManager = model.Extension.CustomPropertyManager("")
         ' GetNames returns Nothing when there are no properties, so it is checked before the loop.
@@ -181,7 +183,7 @@ Public Class OptionDialog
                 Me.radioButtonUserAndConfigProperty.Checked = True
             ' Any unrecognised value falls back to specific properties.
             Case Else
-                fncWriteValueString("SystemData", "GetAtt", "0", strINIPath)
+                fncWriteValueString("GetAttSW", "GetAtt", "0", strINIPath)
                 Me.radioButtonSpecificProperty.Checked = True
         End Select
         Me.checkBoxAddPropertyToSelection.Checked = (ShouldAddExistingPropToSelection = "1")

@@ -114,6 +114,7 @@ Partial Public Class SwAddin
                 Dim tsDiff As TimeSpan = CDate(Format(My.Computer.Clock.LocalTime, "yyyy'/'MM'/'dd HH':'mm':'ss")) - dtLicChedate
                 '前回のメッセージ表示から30秒以内のとき(アドイン立ち上げ時)
                 If tsDiff.TotalSeconds >= 0.5 And tsDiff.TotalSeconds <= 30 Then
+                    rkAddin.Close()
                     Return False
                 End If
             End If
@@ -132,8 +133,10 @@ Partial Public Class SwAddin
                 rkAddin.SetValue("99", Format(My.Computer.Clock.LocalTime, "yyyy'/'MM'/'dd HH':'mm':'ss"))
             Else
                 Dim rkAdd = Registry.CurrentUser
-                rkAdd.CreateSubKey(sKeyName).SetValue("99", Format(My.Computer.Clock.LocalTime, "yyyy'/'MM'/'dd HH':'mm':'ss"))
+                rkAddin = rkAdd.CreateSubKey(sKeyName)
+                rkAddin.SetValue("99", Format(My.Computer.Clock.LocalTime, "yyyy'/'MM'/'dd HH':'mm':'ss"))
             End If
+            rkAddin.Close()
             Return False
         End If
 

@@ -177,7 +177,7 @@ Module mdlproperty
         Call fncGetVFData(0, 0, SldDoc2, swConfig.Name)
         For i As Integer = 0 To G_Comps.Count - 1
             SldDoc2 = G_Comps(i).GetModelDoc
-            Call fncGetVFData(i + 1, G_LEVEL(i), G_Comps(i).GetModelDoc, G_Comps(i).ReferencedConfiguration)
+            Call fncGetVFData(i + 1, G_LEVEL(i + 1), G_Comps(i).GetModelDoc, G_Comps(i).ReferencedConfiguration)
         Next i
         SldDoc = Nothing
         SldDoc2 = Nothing
@@ -187,10 +187,11 @@ Module mdlproperty
     End Function
 
     ''' <summary>
-    ''' Mode "1" adds file properties, "2" configuration properties, "3" both. Any other value adds
-    ''' nothing.
+    ''' Mode "1" adds file properties, "2" configuration properties, "3" both. Any other value, or
+    ''' a component whose document is not loaded, adds nothing.
     ''' </summary>
     Private Sub SetupPropertyNames(ByVal doc As ModelDoc2, ByVal configName As String)
+        If doc Is Nothing Then Exit Sub
         If G_INI_GETATT = "1" OrElse G_INI_GETATT = "3" Then
             SetupPropertyName(doc, "")
         End If
@@ -657,8 +658,8 @@ L0:
         Dim strSpOutdata() As String
         Dim strSpOutdata2() As String
 
-        Dim swConfig As Configuration
-        Dim swModelDocExt As ModelDocExtension
+        Dim swConfig As Configuration = Nothing
+        Dim swModelDocExt As ModelDocExtension = Nothing
 
         UNDEF_TYPE_IDX = 0
 
@@ -681,33 +682,33 @@ L0:
                     Select Case strAttName(cnt1)
                         Case "レベル" : G_OUTDATA(intIdx) = G_OUTDATA(intIdx) & "??" & level
                         Case ITEM_NAME_FILE
-                            strpName = pDoc.GetPathName
-                            intIdx2 = InStrRev(strpName, "\")
-                            strpName = Right(strpName, Len(strpName) - intIdx2)
                             If pDoc Is Nothing Then
                                 G_OUTDATA(intIdx) = G_OUTDATA(intIdx) & "??"
                             Else
+                                strpName = pDoc.GetPathName
+                                intIdx2 = InStrRev(strpName, "\")
+                                strpName = Right(strpName, Len(strpName) - intIdx2)
                                 G_OUTDATA(intIdx) = G_OUTDATA(intIdx) & "??" & strpName
                             End If
                         Case "ファイル名のみ"
-                            strpName = pDoc.GetPathName
-                            intIdx2 = InStrRev(strpName, "\")
-                            strpName = Right(strpName, Len(strpName) - intIdx2)
                             If pDoc Is Nothing Then
                                 G_OUTDATA(intIdx) = G_OUTDATA(intIdx) & "??"
                             Else
+                                strpName = pDoc.GetPathName
+                                intIdx2 = InStrRev(strpName, "\")
+                                strpName = Right(strpName, Len(strpName) - intIdx2)
                                 ' Drops the last seven characters, e.g. "a.SLDPRT" gives "a".
                                 G_OUTDATA(intIdx) = G_OUTDATA(intIdx) & "??" & Left(strpName, Len(strpName) - 7)
                             End If
                         Case ITEM_NAME_FOLDER
-                            strpName = pDoc.GetPathName
-                            intIdx2 = InStrRev(strpName, "\")
-                            ' Keeps the path up to, but not including, the last "\", e.g.
-                            ' "C:\w\a.sldprt" gives "C:\w".
-                            strpName = Left(strpName, intIdx2 - 1)
                             If pDoc Is Nothing Then
                                 G_OUTDATA(intIdx) = G_OUTDATA(intIdx) & "??"
                             Else
+                                strpName = pDoc.GetPathName
+                                intIdx2 = InStrRev(strpName, "\")
+                                ' Keeps the path up to, but not including, the last "\", e.g.
+                                ' "C:\w\a.sldprt" gives "C:\w".
+                                strpName = Left(strpName, intIdx2 - 1)
                                 G_OUTDATA(intIdx) = G_OUTDATA(intIdx) & "??" & strpName
                             End If
                         Case ITEM_NAME_CONFIG
@@ -723,8 +724,9 @@ L0:
                     If strAttType(cnt1) = "C" Then
                         Buff2 = ""
                         ' SW values are read from SldDoc2, not pDoc, so the caller must point
-                        ' SldDoc2 at the same document before each call.
-                        swConfig = SldDoc2.GetConfigurationByName(strConfN)
+                        ' SldDoc2 at the same document before each call. A document that is
+                        ' not loaded gives an empty field.
+                        If Not SldDoc2 Is Nothing Then swConfig = SldDoc2.GetConfigurationByName(strConfN)
                         If Not swConfig Is Nothing Then
                             swConfig.CustomPropertyManager.Get2(strAttName(cnt1), Buff, Buff2)
                             swConfig = Nothing
@@ -738,7 +740,7 @@ L0:
                         End If
                     ElseIf strAttType(cnt1) = "U" Then
                         Buff2 = ""
-                        swModelDocExt = SldDoc2.Extension
+                        If Not SldDoc2 Is Nothing Then swModelDocExt = SldDoc2.Extension
                         If Not swModelDocExt Is Nothing Then
                             swModelDocExt.CustomPropertyManager("").Get2(strAttName(cnt1), Buff, Buff2)
                             swModelDocExt = Nothing

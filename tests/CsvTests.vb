@@ -25,13 +25,14 @@ Public Class CsvTests
     <Fact>
     Public Sub ExportWritesTheVisibleColumnsAndTheKeys()
         OpenWith("[SystemData]", "ファイル名=0", "フォルダ名=0")
+        Form.DataGridViewMain.Rows(1).Cells(Column("部品番号(U)")).Value = "P,""0"""
         Using dialogs As New Dialogs(Path.Combine(Folder, "out"))
             Form.ButtonExportAsCSV.PerformClick()
             Assert.Equal({"CSVファイルが保存されました: " & Path.Combine(Folder, "out.csv")}, dialogs.Seen)
         End Using
         Assert.Equal({"No.,レベル,ファイル名,ｺﾝﾌｨｷﾞｭﾚｰｼｮﾝ名,部品番号(U),⇒(評価値),材質(C),⇒(評価値)",
                       "1,0,top.SLDASM,Default,,,,",
-                      "2,1, p.SLDPRT,Default,P-0,P-0,,",
+                      "2,1, p.SLDPRT,Default,""P,""""0"""""",P-0,,",
                       "3,1, bolt.SLDPRT,M8,B-8,B-8,SS400,SS400",
                       "4,1, bolt.SLDPRT,M10,B-8,B-8,,"}, File.ReadAllLines(Path.Combine(Folder, "out.csv")))
     End Sub

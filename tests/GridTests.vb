@@ -78,6 +78,21 @@ Public Class GridTests
     End Sub
 
     <Fact>
+    Public Sub AComponentWhoseFileIsMissingGivesAnEmptyRow()
+        Assembly("a-1;File=a.SLDPRT", "gone-1;File=gone.SLDPRT;Configuration=Default")
+        Doc("a.SLDPRT", "[Properties]", "名称=板")
+        For Each mode In {"0", "3"}
+            Ini("[GetAttSW]", "GetAtt=" & mode, "[CompAtt]", "CompAtt1=0,部品番号,部品番号,U,SW,,1", "CompAtt2=0,材質,材質,C,SW,,1")
+            Using dialogs As New Dialogs("Yes", New Action(Of Form)(Sub(f) CType(f, OptionDialog).buttonCancel.PerformClick()))
+                Open("top.SLDASM")
+                Form.ButtonSettings.PerformClick()
+                Assert.Equal({"編集中の内容は失われます。よろしいですか？"}, dialogs.Seen)
+            End Using
+            Assert.Equal({"top.SLDASM|Default|A-1", " a.SLDPRT|Default|", " ||"}, Rows(3, 5, Column("部品番号(U)")))
+        Next
+    End Sub
+
+    <Fact>
     Public Sub PickListsAndReadOnlyColumns()
         Assembly("a-1;File=a.SLDPRT", "b-1;File=b.SLDPRT")
         Doc("a.SLDPRT", "[Configuration Default]", "材質=SS400")

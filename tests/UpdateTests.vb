@@ -4,8 +4,8 @@ Public Class UpdateTests
     Private ReadOnly logPath As String = Path.Combine(AddinFolder, "SWCK_EditProperty.txt")
 
     Public Sub New()
-        Doc("top.SLDASM", "[Configuration Default]", "[Component p-1]", "File=p.SLDPRT", "[Component q-1]", "File=q.SLDPRT", "Configuration=Gone")
-        Doc("p.SLDPRT", "[Properties]", "古い=x", "[Configuration Default]", "古いC=y")
+        Doc("top.SLDASM", "[Configuration Default]", "[Component p-1]", "File=p.SLDPRT", "Configuration=Default", "[Component q-1]", "File=q.SLDPRT", "Configuration=Gone")
+        Doc("p.SLDPRT", "[Properties]", "古い=x", "[Configuration Other]", "古いO=z", "[Configuration Default]", "古いC=y")
         Doc("q.SLDPRT", "[Configuration Default]")
         Ini("[CompAtt]", "CompAtt1=0,部品番号,部品番号,U,SW,,1", "CompAtt2=0,材質,材質,C,SW,,1")
         Open("top.SLDASM")
@@ -46,7 +46,7 @@ Public Class UpdateTests
         Assert.Equal({"プロパティ更新時に既存のプロパティを全て削除します。よろしいですか。"}, Refresh("No"))
         Assert.Equal("", Prop("p.SLDPRT", "", "部品番号"))
         Refresh("Yes")
-        Assert.Equal({"", "", "P-1"}, {Prop("p.SLDPRT", "", "古い"), Prop("p.SLDPRT", "Default", "古いC"), Prop("p.SLDPRT", "", "部品番号")})
+        Assert.Equal({"", "", "P-1", "z"}, {Prop("p.SLDPRT", "", "古い"), Prop("p.SLDPRT", "Default", "古いC"), Prop("p.SLDPRT", "", "部品番号"), Prop("p.SLDPRT", "Other", "古いO")})
     End Sub
 
     <Fact>
@@ -70,5 +70,10 @@ Public Class UpdateTests
         Form.DataGridViewMain.Rows(1).Cells(4).Value = Path.Combine(Folder, "missing")
         Assert.Equal({"全てのプロパティ更新に失敗しました。"}, Refresh())
         Assert.Equal("P-1", Prop("p.SLDPRT", "", "部品番号"))
+        ' A failed property before one that is written still fails the row.
+        Ini("[CompAtt]", "CompAtt1=0,,無名,U,SW,,1", "CompAtt2=0,部品番号,部品番号,U,SW,,1")
+        Open("top.SLDASM")
+        Form.DataGridViewMain.Rows(1).Cells(0).Value = True
+        Assert.Equal({"プロパティを更新しました。一部更新に失敗があります。"}, Refresh())
     End Sub
 End Class

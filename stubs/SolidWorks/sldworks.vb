@@ -270,8 +270,9 @@ Namespace SolidWorks.Interop.sldworks
             Return If(names.Count = 0, Nothing, names.ToArray())
         End Function
 
-        ''' <summary>Adds or replaces the value; 0 is success.</summary>
+        ''' <summary>Adds or replaces the value; 0 is success, 1 a failure (a property needs a name).</summary>
         Public Function Add3(ByVal FieldName As String, ByVal FieldType As Integer, ByVal FieldValue As String, ByVal OverwriteExisting As Integer) As Integer
+            If FieldName = "" Then Return 1
             If Not values.ContainsKey(FieldName) Then names.Add(FieldName)
             values(FieldName) = FieldValue
             Return 0
@@ -334,12 +335,14 @@ Namespace SolidWorks.Interop.sldworks
             Return If(entry.TryGetValue(key, text), text = "1", defaultValue)
         End Function
 
+        ''' <summary>None for a component whose file was not found.</summary>
         Public Function GetChildren() As Object
+            If doc Is Nothing Then Return New Object() {}
             If children Is Nothing Then
                 Dim prefix As String = If(Name = "", "", Name & "/")
                 children = (From e In doc.ComponentEntries
                             Let childDoc = doc.OpenChild(e("File"))
-                            Let config = If(e.ContainsKey("Configuration"), e("Configuration"), childDoc.ConfigurationManager.ActiveConfiguration.Name)
+                            Let config = If(e.ContainsKey("Configuration"), e("Configuration"), childDoc?.ConfigurationManager.ActiveConfiguration.Name)
                             Let child = New Component2(childDoc, prefix & e("Name"), config, e)
                             Order By child.Name Select CObj(child)).ToArray()
             End If
