@@ -27,7 +27,7 @@ Partial Class MainForm
         Dim DataGridViewCellStyle3 As System.Windows.Forms.DataGridViewCellStyle = New System.Windows.Forms.DataGridViewCellStyle()
         Dim DataGridViewCellStyle4 As System.Windows.Forms.DataGridViewCellStyle = New System.Windows.Forms.DataGridViewCellStyle()
         Me.DataGridViewMain = New System.Windows.Forms.DataGridView()
-        Me.CheckBoxDeletePropertyWhenReflesh = New BrinoNix.CheckBoxEx()
+        Me.CheckBoxDeletePropertyWhenRefresh = New BrinoNix.CheckBoxEx()
         Me.ButtonClose = New BrinoNix.ButtonEx()
         Me.ButtonRefresh = New BrinoNix.ButtonEx()
         Me.ButtonLoadCSV = New BrinoNix.ButtonEx()
@@ -61,16 +61,16 @@ Partial Class MainForm
         Me.DataGridViewMain.Size = New System.Drawing.Size(896, 349)
         Me.DataGridViewMain.TabIndex = 7
         '
-        'CheckBoxDeletePropertyWhenReflesh
+        'CheckBoxDeletePropertyWhenRefresh
         '
-        Me.CheckBoxDeletePropertyWhenReflesh.AutoSize = True
-        Me.CheckBoxDeletePropertyWhenReflesh.Font = New System.Drawing.Font("Yu Gothic UI", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
-        Me.CheckBoxDeletePropertyWhenReflesh.Location = New System.Drawing.Point(407, 373)
-        Me.CheckBoxDeletePropertyWhenReflesh.Name = "CheckBoxDeletePropertyWhenReflesh"
-        Me.CheckBoxDeletePropertyWhenReflesh.Size = New System.Drawing.Size(289, 21)
-        Me.CheckBoxDeletePropertyWhenReflesh.TabIndex = 11
-        Me.CheckBoxDeletePropertyWhenReflesh.Text = "プロパティ更新時に既存のプロパティを全て削除する"
-        Me.CheckBoxDeletePropertyWhenReflesh.UseVisualStyleBackColor = True
+        Me.CheckBoxDeletePropertyWhenRefresh.AutoSize = True
+        Me.CheckBoxDeletePropertyWhenRefresh.Font = New System.Drawing.Font("Yu Gothic UI", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
+        Me.CheckBoxDeletePropertyWhenRefresh.Location = New System.Drawing.Point(407, 373)
+        Me.CheckBoxDeletePropertyWhenRefresh.Name = "CheckBoxDeletePropertyWhenRefresh"
+        Me.CheckBoxDeletePropertyWhenRefresh.Size = New System.Drawing.Size(289, 21)
+        Me.CheckBoxDeletePropertyWhenRefresh.TabIndex = 11
+        Me.CheckBoxDeletePropertyWhenRefresh.Text = "プロパティ更新時に既存のプロパティを全て削除する"
+        Me.CheckBoxDeletePropertyWhenRefresh.UseVisualStyleBackColor = True
         '
         'ButtonClose
         '
@@ -237,7 +237,7 @@ Partial Class MainForm
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 12.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.ClientSize = New System.Drawing.Size(920, 409)
-        Me.Controls.Add(Me.CheckBoxDeletePropertyWhenReflesh)
+        Me.Controls.Add(Me.CheckBoxDeletePropertyWhenRefresh)
         Me.Controls.Add(Me.ButtonClose)
         Me.Controls.Add(Me.ButtonRefresh)
         Me.Controls.Add(Me.ButtonLoadCSV)
@@ -256,7 +256,7 @@ Partial Class MainForm
 
     End Sub
     Friend WithEvents DataGridViewMain As System.Windows.Forms.DataGridView
-    Friend WithEvents CheckBoxDeletePropertyWhenReflesh As BrinoNix.CheckBoxEx
+    Friend WithEvents CheckBoxDeletePropertyWhenRefresh As BrinoNix.CheckBoxEx
     Friend WithEvents ButtonClose As BrinoNix.ButtonEx
     Friend WithEvents ButtonRefresh As BrinoNix.ButtonEx
     Friend WithEvents ButtonLoadCSV As BrinoNix.ButtonEx

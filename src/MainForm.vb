@@ -49,7 +49,7 @@ Public Class MainForm
             Return
         End If
 
-        If CheckBoxDeletePropertyWhenReflesh.Checked AndAlso
+        If CheckBoxDeletePropertyWhenRefresh.Checked AndAlso
             MsgBox(
                 "プロパティ更新時に既存のプロパティを全て削除します。よろしいですか。",
                 MsgBoxStyle.YesNo, "プロパティ編集登録ツール") = MsgBoxResult.No Then
@@ -165,7 +165,7 @@ Public Class MainForm
 
             ' Deletion clears the file-level properties and the properties of the configuration
             ' named in cell 5.
-            If CheckBoxDeletePropertyWhenReflesh.Checked Then
+            If CheckBoxDeletePropertyWhenRefresh.Checked Then
                 Dim propertyNamesArray = CType(swCustPropMgr.GetNames, String())
                 If propertyNamesArray IsNot Nothing Then
                     For Each propertyName In propertyNamesArray
@@ -348,7 +348,7 @@ Public Class MainForm
 
             Dim r As Integer, c As Integer
             Dim strLine As String, strTarget As Object, strSp As Object, iColumnLength As Integer, iCSVDataContent As Object
-            Dim columnIndexs() As Integer
+            Dim columnIndexes() As Integer
             Dim csvHeaderArray As Object
             Dim keyIndex As Integer
             Dim headerText As String
@@ -423,9 +423,9 @@ Public Class MainForm
 
                 headerText = ""
 
-                ReDim columnIndexs(UBound(strTarget))
+                ReDim columnIndexes(UBound(strTarget))
                 For c = 0 To UBound(strTarget)
-                    columnIndexs(c) = -1
+                    columnIndexes(c) = -1
                     If InStr(strTarget(c), "???") > 0 Then
                         strSp = Replace(strTarget(c), "???", ",")
                     Else
@@ -441,7 +441,7 @@ Public Class MainForm
                         ' that match nothing keep -1.
                         If strSp = DataGridViewMain.Columns(iColumnCount).HeaderText AndAlso strSp <> "⇒(評価値)" OrElse
                                 strSp = "⇒(評価値)" AndAlso headerText = DataGridViewMain.Columns(iColumnCount - 1).HeaderText Then
-                            columnIndexs(c) = iColumnCount
+                            columnIndexes(c) = iColumnCount
                             Exit For
                         End If
                     Next
@@ -503,7 +503,7 @@ Public Class MainForm
                         strTarget = Split(strLine, ",")
 
                         For r = 0 To DataGridViewMain.RowCount - 1
-                            If MatchDataGridViewRow(keyIndex, strTarget, columnIndexs, DataGridViewMain.Rows(r), csvHeaderArray) Then
+                            If MatchDataGridViewRow(keyIndex, strTarget, columnIndexes, DataGridViewMain.Rows(r), csvHeaderArray) Then
                                 For c = 0 To (iColumnLength - 1)
                                     ' Data rows shorter than the header get empty strings for the
                                     ' missing trailing fields.
@@ -512,7 +512,7 @@ Public Class MainForm
                                     ' (checkbox, No, level, file name, folder, configuration)
                                     ' identify the row and are never overwritten from the CSV;
                                     ' unmapped CSV columns (-1) are skipped too.
-                                    If columnIndexs(c) >= 6 Then
+                                    If columnIndexes(c) >= 6 Then
                                         If InStr(iCSVDataContent, "???") > 0 Then
                                             strSp = Replace(iCSVDataContent, "???", ",")
                                         Else
@@ -520,13 +520,13 @@ Public Class MainForm
                                         End If
                                         ' Evaluated-value cells are cleared instead of filled,
                                         ' because their CSV content is a result and not an input.
-                                        If ColumnNameIsForEvaluatedValue(DataGridViewMain.Columns(columnIndexs(c)).Name) Then
-                                            DataGridViewMain.Rows(r).Cells(columnIndexs(c)).Value = ""
-                                        ElseIf ShouldRefreshOnlyBlankCell AndAlso Trim(DataGridViewMain.Rows(r).Cells(columnIndexs(c)).Value) <> "" Then
+                                        If ColumnNameIsForEvaluatedValue(DataGridViewMain.Columns(columnIndexes(c)).Name) Then
+                                            DataGridViewMain.Rows(r).Cells(columnIndexes(c)).Value = ""
+                                        ElseIf ShouldRefreshOnlyBlankCell AndAlso Trim(DataGridViewMain.Rows(r).Cells(columnIndexes(c)).Value) <> "" Then
                                             ' Do nothing.
                                         Else
                                             ' セル毎に処理を行う
-                                            Dim targetCell = DataGridViewMain.Rows(r).Cells(columnIndexs(c))
+                                            Dim targetCell = DataGridViewMain.Rows(r).Cells(columnIndexes(c))
                                             If TypeOf targetCell Is DataGridViewComboBoxCell Then
                                                 ' セルはコンボボックス
                                                 Dim cbCell As DataGridViewComboBoxCell = CType(targetCell, DataGridViewComboBoxCell)
@@ -575,9 +575,9 @@ Public Class MainForm
     ''' G_INI_CSVIN_TYPE. Rows too short to hold the key field never match, nor does any row
     ''' when the custom key's CSV column maps to no grid column.
     ''' </summary>
-    Private Function MatchDataGridViewRow(keyIndex As Integer, csvDataRowArray() As String, targetColumnIndexs() As Integer, dataGridViewRow As DataGridViewRow, csvHeaderArray As Object) As Boolean
+    Private Function MatchDataGridViewRow(keyIndex As Integer, csvDataRowArray() As String, targetColumnIndexes() As Integer, dataGridViewRow As DataGridViewRow, csvHeaderArray As Object) As Boolean
         Const CSVIN_TYPE_FILE_NAME = "0"
-        Const CSVIN_TYPE_FILE_NAME_AND_CONFIGRATION_NAME = "1"
+        Const CSVIN_TYPE_FILE_NAME_AND_CONFIGURATION_NAME = "1"
         Const CSVIN_TYPE_CUSTOM_KEY = "2"
 
         Select Case G_INI_CSVIN_TYPE
@@ -586,25 +586,25 @@ Public Class MainForm
                 If fileNameIndex > UBound(csvDataRowArray) Then
                     Return False
                 Else
-                    Return MatchDWGValueByHeaderText(dataGridViewRow, "ファイル名", csvDataRowArray(fileNameIndex))
+                    Return MatchDataGridViewValueByHeaderText(dataGridViewRow, "ファイル名", csvDataRowArray(fileNameIndex))
                 End If
-            Case CSVIN_TYPE_FILE_NAME_AND_CONFIGRATION_NAME
+            Case CSVIN_TYPE_FILE_NAME_AND_CONFIGURATION_NAME
                 Dim fileNameIndex = MatchCSVIndexByHeaderText(csvHeaderArray, "ファイル名")
                 Dim configIndex = MatchCSVIndexByHeaderText(csvHeaderArray, "ｺﾝﾌｨｷﾞｭﾚｰｼｮﾝ名")
                 If fileNameIndex > UBound(csvDataRowArray) OrElse configIndex > UBound(csvDataRowArray) Then
                     Return False
                 Else
-                    Return MatchDWGValueByHeaderText(dataGridViewRow, "ファイル名", csvDataRowArray(fileNameIndex)) AndAlso
-                            MatchDWGValueByHeaderText(dataGridViewRow, "ｺﾝﾌｨｷﾞｭﾚｰｼｮﾝ名", csvDataRowArray(configIndex))
+                    Return MatchDataGridViewValueByHeaderText(dataGridViewRow, "ファイル名", csvDataRowArray(fileNameIndex)) AndAlso
+                            MatchDataGridViewValueByHeaderText(dataGridViewRow, "ｺﾝﾌｨｷﾞｭﾚｰｼｮﾝ名", csvDataRowArray(configIndex))
                 End If
             Case CSVIN_TYPE_CUSTOM_KEY
                 If keyIndex > UBound(csvDataRowArray) OrElse
-                        keyIndex > UBound(targetColumnIndexs) OrElse targetColumnIndexs(keyIndex) = -1 Then
+                        keyIndex > UBound(targetColumnIndexes) OrElse targetColumnIndexes(keyIndex) = -1 Then
                     Return False
                 Else
                     ' The custom key compares the trimmed CSV value with the grid cell that the
                     ' key's CSV column was mapped to.
-                    Return Trim(csvDataRowArray(keyIndex)) = Trim(dataGridViewRow.Cells(targetColumnIndexs(keyIndex)).Value)
+                    Return Trim(csvDataRowArray(keyIndex)) = Trim(dataGridViewRow.Cells(targetColumnIndexes(keyIndex)).Value)
                 End If
             Case Else
                 Return False
@@ -616,7 +616,7 @@ Public Class MainForm
         DataGridViewMain.ColumnHeadersDefaultCellStyle.Font = New System.Drawing.Font("YU Gothic UI", 9.75!)
     End Sub
 
-    Private Function MatchDWGValueByHeaderText(targetRow As DataGridViewRow, targetHeaderText As String, text As String) As Boolean
+    Private Function MatchDataGridViewValueByHeaderText(targetRow As DataGridViewRow, targetHeaderText As String, text As String) As Boolean
         For Each cell As DataGridViewCell In targetRow.Cells
             If targetRow.DataGridView.Columns(cell.ColumnIndex).HeaderText = targetHeaderText Then
                 ' File and configuration names compare trimmed and case-insensitive, and the first

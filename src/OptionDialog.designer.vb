@@ -58,7 +58,7 @@ Partial Class OptionDialog
         Me.ColumnHeader4 = CType(New System.Windows.Forms.ColumnHeader(), System.Windows.Forms.ColumnHeader)
         Me.ColumnHeader2 = CType(New System.Windows.Forms.ColumnHeader(), System.Windows.Forms.ColumnHeader)
         Me.buttonAddDisplayProperty = New BrinoNix.ButtonEx()
-        Me.buttonDeleteDisplayProertyRow = New BrinoNix.ButtonEx()
+        Me.buttonDeleteDisplayPropertyRow = New BrinoNix.ButtonEx()
         Me.GroupBox2 = New System.Windows.Forms.GroupBox()
         Me.checkBoxShowValue = New BrinoNix.CheckBoxEx()
         Me.checkBoxShowConfigName = New BrinoNix.CheckBoxEx()
@@ -247,7 +247,7 @@ Partial Class OptionDialog
         Me.GroupBox1.Controls.Add(Me.radioButtonUserProperty)
         Me.GroupBox1.Controls.Add(Me.ListViewSpecificProperty)
         Me.GroupBox1.Controls.Add(Me.buttonAddDisplayProperty)
-        Me.GroupBox1.Controls.Add(Me.buttonDeleteDisplayProertyRow)
+        Me.GroupBox1.Controls.Add(Me.buttonDeleteDisplayPropertyRow)
         Me.GroupBox1.Font = New System.Drawing.Font("Yu Gothic UI", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
         Me.GroupBox1.Location = New System.Drawing.Point(226, 11)
         Me.GroupBox1.Name = "GroupBox1"
@@ -479,17 +479,17 @@ Partial Class OptionDialog
         Me.buttonAddDisplayProperty.Text = "追加"
         Me.buttonAddDisplayProperty.UseVisualStyleBackColor = True
         '
-        'buttonDeleteDisplayProertyRow
+        'buttonDeleteDisplayPropertyRow
         '
-        Me.buttonDeleteDisplayProertyRow.FlatAppearance.BorderColor = System.Drawing.Color.Silver
-        Me.buttonDeleteDisplayProertyRow.FlatStyle = System.Windows.Forms.FlatStyle.Flat
-        Me.buttonDeleteDisplayProertyRow.Font = New System.Drawing.Font("Yu Gothic UI", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
-        Me.buttonDeleteDisplayProertyRow.Location = New System.Drawing.Point(350, 367)
-        Me.buttonDeleteDisplayProertyRow.Name = "buttonDeleteDisplayProertyRow"
-        Me.buttonDeleteDisplayProertyRow.Size = New System.Drawing.Size(104, 30)
-        Me.buttonDeleteDisplayProertyRow.TabIndex = 15
-        Me.buttonDeleteDisplayProertyRow.Text = "選択行を削除"
-        Me.buttonDeleteDisplayProertyRow.UseVisualStyleBackColor = True
+        Me.buttonDeleteDisplayPropertyRow.FlatAppearance.BorderColor = System.Drawing.Color.Silver
+        Me.buttonDeleteDisplayPropertyRow.FlatStyle = System.Windows.Forms.FlatStyle.Flat
+        Me.buttonDeleteDisplayPropertyRow.Font = New System.Drawing.Font("Yu Gothic UI", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
+        Me.buttonDeleteDisplayPropertyRow.Location = New System.Drawing.Point(350, 367)
+        Me.buttonDeleteDisplayPropertyRow.Name = "buttonDeleteDisplayPropertyRow"
+        Me.buttonDeleteDisplayPropertyRow.Size = New System.Drawing.Size(104, 30)
+        Me.buttonDeleteDisplayPropertyRow.TabIndex = 15
+        Me.buttonDeleteDisplayPropertyRow.Text = "選択行を削除"
+        Me.buttonDeleteDisplayPropertyRow.UseVisualStyleBackColor = True
         '
         'GroupBox2
         '
@@ -660,7 +660,7 @@ Partial Class OptionDialog
     Friend WithEvents radioButtonConfigProperty As RadioButtonEx
     Friend WithEvents radioButtonUserProperty As RadioButtonEx
     Friend WithEvents buttonAddDisplayProperty As ButtonEx
-    Friend WithEvents buttonDeleteDisplayProertyRow As ButtonEx
+    Friend WithEvents buttonDeleteDisplayPropertyRow As ButtonEx
     Friend WithEvents checkBoxShowValue As CheckBoxEx
     Friend WithEvents checkBoxShowConfigName As CheckBoxEx
     Friend WithEvents checkBoxShowFolderName As CheckBoxEx

@@ -262,7 +262,7 @@ Public Class OptionDialog
         ListViewSpecificProperty.Items.Add(lvi)
     End Sub
 
-    Private Sub buttonDeleteDisplayProertyRow_Click(sender As Object, e As EventArgs) Handles buttonDeleteDisplayProertyRow.Click
+    Private Sub buttonDeleteDisplayPropertyRow_Click(sender As Object, e As EventArgs) Handles buttonDeleteDisplayPropertyRow.Click
         For Each item In ListViewSpecificProperty.SelectedItems()
             Me.ListViewSpecificProperty.Items.Remove(item)
         Next
@@ -284,7 +284,7 @@ Public Class OptionDialog
         textBoxNewPropertyCsvName.Enabled = radioButtonSpecificProperty.Checked
         checkBoxEditable.Enabled = radioButtonSpecificProperty.Checked
         buttonAddDisplayProperty.Enabled = radioButtonSpecificProperty.Checked
-        buttonDeleteDisplayProertyRow.Enabled = radioButtonSpecificProperty.Checked
+        buttonDeleteDisplayPropertyRow.Enabled = radioButtonSpecificProperty.Checked
         buttonListUp.Enabled = radioButtonSpecificProperty.Checked
         buttonListDown.Enabled = radioButtonSpecificProperty.Checked
         buttonNewPropertyCsv.Enabled = radioButtonSpecificProperty.Checked

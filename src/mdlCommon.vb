@@ -14,7 +14,7 @@ Module mdlCommon
     Public Const INI_SaveFol_Path As String = "SavePath"
 
     ' INIファイルから読み込む関数
-    Function fncSysIniRead(ByVal strWkKbn As String, ByVal strWkKey As String, ByVal strIniFileName As String, ByVal defaultValue As String, Optional ByVal shouldGenarateKeyIfBlank As Boolean = True) As String
+    Function fncSysIniRead(ByVal strWkKbn As String, ByVal strWkKey As String, ByVal strIniFileName As String, ByVal defaultValue As String, Optional ByVal shouldGenerateKeyIfBlank As Boolean = True) As String
 
         Dim strIniRead As New String(vbNullChar, 512)
         Dim intIniLength As Short = 512
@@ -31,7 +31,7 @@ Module mdlCommon
         result = Trim(Left(strIniRead, InStr(strIniRead, vbNullChar) - 1))
 
         ' When key generation is off, the caller receives the literal "ERR" for a missing key.
-        If result = "ERR" AndAlso shouldGenarateKeyIfBlank Then
+        If result = "ERR" AndAlso shouldGenerateKeyIfBlank Then
             fncWriteValueString(strWkKbn, key, defaultValue, strIniFileName)
             Return defaultValue
         Else

@@ -1143,8 +1143,8 @@ L0:
             ' columns become read-only and greyed. Add throws on a repeated key, and On Error
             ' skips it.
             For Each attribInfo In G_INI_COMPATT
-                Dim splitedCompInfo As String() = Split(attribInfo, ",")
-                visibleNameAndTypePairs.Add(splitedCompInfo(1) & If(splitedCompInfo(3) <> "C", "(U)", "(C)"), splitedCompInfo(6) = "0")
+                Dim splitCompInfo As String() = Split(attribInfo, ",")
+                visibleNameAndTypePairs.Add(splitCompInfo(1) & If(splitCompInfo(3) <> "C", "(U)", "(C)"), splitCompInfo(6) = "0")
             Next
             For Each column As DataGridViewColumn In .Columns
                 ' Headers not in the dictionary, such as the fixed and evaluated columns, raise an

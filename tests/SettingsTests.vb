@@ -65,7 +65,7 @@ Public Class SettingsTests
                                 steps.Add(Items(dialog))
                                 dialog.buttonListDown.PerformClick()
                                 steps.Add(Items(dialog))
-                                dialog.buttonDeleteDisplayProertyRow.PerformClick()
+                                dialog.buttonDeleteDisplayPropertyRow.PerformClick()
                                 steps.Add(Items(dialog))
                                 fields &= "/" & dialog.comboBoxNewPropertyFieldName.Text & dialog.textBoxNewPropertyCsvName.Text & dialog.ComboBoxNewPropertyType.SelectedIndex
                                 dialog.buttonCancel.PerformClick()

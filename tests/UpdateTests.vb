@@ -41,7 +41,7 @@ Public Class UpdateTests
 
     <Fact>
     Public Sub DeletingExistingPropertiesFirstAsks()
-        Form.CheckBoxDeletePropertyWhenReflesh.Checked = True
+        Form.CheckBoxDeletePropertyWhenRefresh.Checked = True
         SetRow(1, "P-1", "SS400")
         Assert.Equal({"プロパティ更新時に既存のプロパティを全て削除します。よろしいですか。"}, Refresh("No"))
         Assert.Equal("", Prop("p.SLDPRT", "", "部品番号"))
