@@ -27,8 +27,8 @@ Public Class MainForm
 
         Dim iErrs As Long
         Dim iWarnings As Long
-        Dim isOccurError As Boolean = True
-        Dim isEvaluatedValueIsCorrect As Boolean = True
+        Dim noRowUpdated As Boolean = True
+        Dim allWritesSucceeded As Boolean = True
         Dim logFilePath As String = My.Application.Info.DirectoryPath & "\SWCK_EditProperty.txt"
 
         If Not (Aggregate row In DataGridViewMain.Rows.Cast(Of DataGridViewRow)()
@@ -75,7 +75,7 @@ Public Class MainForm
                         modeldoc = swApplication.OpenDoc6(FolderName & "\" & FileName, swDocumentTypes_e.swDocPART, swOpenDocOptions_e.swOpenDocOptions_Silent, "", iErrs, iWarnings)
                     End If
 
-                    Dim temp = New System.Text.UTF8Encoding(False)
+                    Dim logEncoding = New System.Text.UTF8Encoding(False)
 
                     ' When OpenDoc6 fails, nothing is logged and the row stays checked, so it is
                     ' not counted as a success or a failure.
@@ -85,15 +85,15 @@ Public Class MainForm
                                                        "[" & .Rows(iRow).Cells(2).Value & "]" &
                                                        "[" & Trim(CStr(.Rows(iRow).Cells(3).Value)) & "]" &
                                                        "[" & .Rows(iRow).Cells(4).Value & "]" &
-                                                       "[" & .Rows(iRow).Cells(5).Value & "]を更新しました(正常)" & vbCrLf, temp)
-                            isOccurError = False
+                                                       "[" & .Rows(iRow).Cells(5).Value & "]を更新しました(正常)" & vbCrLf, logEncoding)
+                            noRowUpdated = False
                         Else
                             File.AppendAllText(logFilePath, "[" & .Rows(iRow).Cells(1).Value & "]" &
                                                        "[" & .Rows(iRow).Cells(2).Value & "]" &
                                                        "[" & Trim(CStr(.Rows(iRow).Cells(3).Value)) & "]" &
                                                        "[" & .Rows(iRow).Cells(4).Value & "]" &
-                                                       "[" & .Rows(iRow).Cells(5).Value & "]は更新できませんでした。" & vbCrLf, temp)
-                            isEvaluatedValueIsCorrect = False
+                                                       "[" & .Rows(iRow).Cells(5).Value & "]は更新できませんでした。" & vbCrLf, logEncoding)
+                            allWritesSucceeded = False
                         End If
                         ' Processed rows are unchecked whether the write succeeded or not.
                         .Rows(iRow).Cells(0).Value = 0
@@ -110,10 +110,10 @@ Public Class MainForm
 
         ' Any failed write takes priority and opens the log. "All failed" appears only when no row
         ' succeeded and no write failed, which happens when every selected file failed to open.
-        If isEvaluatedValueIsCorrect = False Then
+        If allWritesSucceeded = False Then
             MsgBox("プロパティを更新しました。一部更新に失敗があります。", MsgBoxStyle.Information, "プロパティ編集登録ツール")
             Shell("Notepad.exe " & logFilePath, AppWinStyle.NormalFocus)
-        ElseIf isOccurError Then
+        ElseIf noRowUpdated Then
             MsgBox("全てのプロパティ更新に失敗しました。", MsgBoxStyle.Exclamation, "プロパティ編集登録ツール")
         Else
             MsgBox("プロパティを更新しました。", MsgBoxStyle.Information, "プロパティ編集登録ツール")
@@ -139,15 +139,15 @@ Public Class MainForm
 
 
     ''' <summary>
-    ''' Writes the grid row GI into pDoc's custom properties. Each G_INI_COMPATT entry from index 3
-    ''' on is split on commas into [1] property name, [2] column label and [3] U or C. U entries go
-    ''' to the file-level manager (""), and C entries go to the configuration named in cell 5. The
-    ''' function returns False when an exception occurs.
+    ''' Writes the grid row rowIndex into pDoc's custom properties. Each G_INI_COMPATT entry from
+    ''' index 3 on is split on commas into [1] property name, [2] column label and [3] U or C. U
+    ''' entries go to the file-level manager (""), and C entries go to the configuration named in
+    ''' cell 5. The function returns False when an exception occurs.
     ''' </summary>
     Public Function fncEditG1(pDoc As ModelDoc2,
-                           GI As Long) As Boolean
+                           rowIndex As Long) As Boolean
 
-        Dim GD As Long
+        Dim entryIndex As Long
         Dim lgRet As Long
         Dim iRetc As Integer
         Dim strTarget As String
@@ -159,7 +159,7 @@ Public Class MainForm
             Dim swCustPropMgr As CustomPropertyManager
             swCustPropMgr = pDoc.Extension.CustomPropertyManager("")
 
-            strTarget = Me.DataGridViewMain.Rows.Item(GI).Cells.Item(5).Value
+            strTarget = Me.DataGridViewMain.Rows.Item(rowIndex).Cells.Item(5).Value
             Dim swCustPropMgrConf As CustomPropertyManager
             swCustPropMgrConf = pDoc.Extension.CustomPropertyManager(strTarget)
 
@@ -184,8 +184,8 @@ Public Class MainForm
 
 
             ' プロパティの追加
-            For GD = 3 To UBound(mdlproperty.G_INI_COMPATT)
-                strSpINI_CompAtt = Split(mdlproperty.G_INI_COMPATT(GD), ",")
+            For entryIndex = 3 To UBound(mdlproperty.G_INI_COMPATT)
+                strSpINI_CompAtt = Split(mdlproperty.G_INI_COMPATT(entryIndex), ",")
                 bFlgOK = True
                 strValue = strSpINI_CompAtt(1)
                 ' U / C と入力値の取得
@@ -195,7 +195,7 @@ Public Class MainForm
                     ' This compares the column Name, not HeaderText. With no matching column the
                     ' value stays "" and is still written.
                     If column.Name = targetHeaderText Then
-                        targetCellValue = DataGridViewMain.Rows(GI).Cells(DataGridViewMain.Columns.IndexOf(column)).Value
+                        targetCellValue = DataGridViewMain.Rows(rowIndex).Cells(DataGridViewMain.Columns.IndexOf(column)).Value
                         Exit For
                     End If
                 Next
@@ -213,7 +213,7 @@ Public Class MainForm
                     End If
                     If Not pDoc.GetSaveFlag Then pDoc.SetSaveFlag()
                 End If
-            Next GD
+            Next entryIndex
 
             ' Any Add3 call that failed leaves lgRet non-zero. If no Add3 ran, lgRet is still 0
             ' and the function returns True.

@@ -293,11 +293,11 @@ Public Class OptionDialog
     End Sub
 
     Private Sub buttonNewPropertyCsv_Click(sender As Object, e As EventArgs) Handles buttonNewPropertyCsv.Click
-        Dim folNames As New OpenFileDialog()
-        folNames.Filter = "CSV files (*.csv)|*.csv"
-        folNames.Title = "プロパティ編集登録ツール"
-        If (folNames.ShowDialog() = Windows.Forms.DialogResult.OK) Then
-            textBoxNewPropertyCsvName.Text = folNames.FileName
+        Dim openFileDialog As New OpenFileDialog()
+        openFileDialog.Filter = "CSV files (*.csv)|*.csv"
+        openFileDialog.Title = "プロパティ編集登録ツール"
+        If (openFileDialog.ShowDialog() = Windows.Forms.DialogResult.OK) Then
+            textBoxNewPropertyCsvName.Text = openFileDialog.FileName
         End If
     End Sub
 

@@ -59,13 +59,13 @@ Module mdlCommon
 
     ' 2分割分類コード数カウント
     Public Function CheckComma(ByRef strAtt As String) As Short
-        Dim sttCnt As Short = 0
-        Dim KanmaCnt As Short = InStr(strAtt, ",")
-        Do Until KanmaCnt = 0
-            sttCnt = sttCnt + 1
-            KanmaCnt = InStr(KanmaCnt + 1, strAtt, ",")
+        Dim commaCount As Short = 0
+        Dim commaPosition As Short = InStr(strAtt, ",")
+        Do Until commaPosition = 0
+            commaCount = commaCount + 1
+            commaPosition = InStr(commaPosition + 1, strAtt, ",")
         Loop
-        Return sttCnt
+        Return commaCount
     End Function
 
     Function ColumnNameIsForEvaluatedValue(ByVal columnName As String) As Boolean

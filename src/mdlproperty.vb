@@ -352,7 +352,7 @@ Module mdlproperty
         ' Walks the children of Comp depth-first. Each kept child gets a G_OUTDATA/G_LEVEL slot
         ' and a G_Comps entry before its own children are visited, so G_Comps(i) lines up with
         ' slot i + 1.
-        Dim Depth As Integer
+        Dim lastChildIndex As Integer
         Dim jyogai(2) As String
         Dim vntComp2 As Object = Nothing
         Dim vntcomp As Object
@@ -361,17 +361,17 @@ Module mdlproperty
         Dim intChk As Integer
 
         vntcomp = Comp.GetChildren
-        Depth = UBound(vntcomp)
-        If Depth >= 0 Then
-            Call subSetJun(vntcomp, vntComp2, Depth)
-            Depth = UBound(vntComp2)
-            ReDim vntcomp(Depth)
-            For lngLoop As Integer = 0 To Depth
+        lastChildIndex = UBound(vntcomp)
+        If lastChildIndex >= 0 Then
+            Call subSetJun(vntcomp, vntComp2, lastChildIndex)
+            lastChildIndex = UBound(vntComp2)
+            ReDim vntcomp(lastChildIndex)
+            For lngLoop As Integer = 0 To lastChildIndex
                 vntcomp(lngLoop) = vntComp2(lngLoop)
             Next
             Dim Pos As Integer = InStrRev(Comp.GetPathName(), "\")
             Dim Path As String = Right(Comp.GetPathName(), (Len(Comp.GetPathName()) - Pos))
-            For i As Integer = 0 To Depth
+            For i As Integer = 0 To lastChildIndex
                 pComp = vntcomp(i)
                 intChk = pComp.GetSuppression
 
@@ -1001,15 +1001,15 @@ L0:
                         Dim intSeek As Long
                         intSeek = FreeFile()
 
-                        Dim S2 As String
+                        Dim listLine As String
                         Dim swReader As New StreamReader(strFileComboName, New UTF8Encoding(False))
                         comboflag = False
                         Using swReader
                             Do While Not swReader.EndOfStream
-                                S2 = swReader.ReadLine()
+                                listLine = swReader.ReadLine()
                                 dgComboCol = DirectCast(dgAryComboCol(cnt1), DataGridViewComboBoxColumn)
-                                If Not dgComboCol.Items.Contains(S2) Then
-                                    dgComboCol.Items.Add(S2)
+                                If Not dgComboCol.Items.Contains(listLine) Then
+                                    dgComboCol.Items.Add(listLine)
                                 End If
                                 comboflag = True
                             Loop
@@ -1044,25 +1044,25 @@ L0:
                             NEWfrmvf.DataGridViewMain.Columns.Insert(cntr + 3, dgAryComboCol(cnt1))
                             cnt1 = cnt1 + 1
                         Else
-                            Dim stringA = strSpTitleData(cntr) & If(isEvaluatedValueColumn(cntr), EVALUATED_VALUE_COLUMN_NAME, "")
-                            Dim stringB = If(isEvaluatedValueColumn(cntr), EVALUATED_VALUE_COLUMN_NAME, strSpTitleData(cntr))
-                            .Columns.Add(stringA, stringB)
+                            Dim columnName = strSpTitleData(cntr) & If(isEvaluatedValueColumn(cntr), EVALUATED_VALUE_COLUMN_NAME, "")
+                            Dim headerText = If(isEvaluatedValueColumn(cntr), EVALUATED_VALUE_COLUMN_NAME, strSpTitleData(cntr))
+                            .Columns.Add(columnName, headerText)
                             .Columns(cntr + 3).SortMode = DataGridViewColumnSortMode.Programmatic
                             .Columns(cntr + 3).AutoSizeMode = DataGridViewAutoSizeColumnMode.None
                             .Columns(cntr + 3).Resizable = DataGridViewTriState.True
                         End If
                     Else
-                        Dim stringA = strSpTitleData(cntr) & If(isEvaluatedValueColumn(cntr), EVALUATED_VALUE_COLUMN_NAME, "")
-                        Dim stringB = If(isEvaluatedValueColumn(cntr), EVALUATED_VALUE_COLUMN_NAME, strSpTitleData(cntr))
-                        .Columns.Add(stringA, stringB)
+                        Dim columnName = strSpTitleData(cntr) & If(isEvaluatedValueColumn(cntr), EVALUATED_VALUE_COLUMN_NAME, "")
+                        Dim headerText = If(isEvaluatedValueColumn(cntr), EVALUATED_VALUE_COLUMN_NAME, strSpTitleData(cntr))
+                        .Columns.Add(columnName, headerText)
                         .Columns(cntr + 3).SortMode = DataGridViewColumnSortMode.Programmatic
                         .Columns(cntr + 3).AutoSizeMode = DataGridViewAutoSizeColumnMode.None
                         .Columns(cntr + 3).Resizable = DataGridViewTriState.True
                     End If
                 Else
-                    Dim stringA = strSpTitleData(cntr) & If(isEvaluatedValueColumn(cntr), EVALUATED_VALUE_COLUMN_NAME, "")
-                    Dim stringB = If(isEvaluatedValueColumn(cntr), EVALUATED_VALUE_COLUMN_NAME, strSpTitleData(cntr))
-                    .Columns.Add(stringA, stringB)
+                    Dim columnName = strSpTitleData(cntr) & If(isEvaluatedValueColumn(cntr), EVALUATED_VALUE_COLUMN_NAME, "")
+                    Dim headerText = If(isEvaluatedValueColumn(cntr), EVALUATED_VALUE_COLUMN_NAME, strSpTitleData(cntr))
+                    .Columns.Add(columnName, headerText)
                     .Columns(cntr + 3).SortMode = DataGridViewColumnSortMode.Programmatic
                     .Columns(cntr + 3).AutoSizeMode = DataGridViewAutoSizeColumnMode.None
                     .Columns(cntr + 3).Resizable = DataGridViewTriState.True
@@ -1105,13 +1105,13 @@ L0:
                             .Rows(cnt3).Cells(cintidx + 3).Value = Space(G_LEVEL(cntr)) & strSpOutdata(cintidx)
                         Else
                             If TypeOf (.Rows(cnt3).Cells(cintidx + 3)) Is DataGridViewComboBoxCell Then
-                                Dim CBL As DataGridViewComboBoxCell = .Rows(cnt3).Cells(cintidx + 3)
+                                Dim comboCell As DataGridViewComboBoxCell = .Rows(cnt3).Cells(cintidx + 3)
                                 ' A value missing from the pick list is shown blank rather than
                                 ' added.
-                                If CBL.Items.Contains(strSpOutdata(cintidx)) Then
-                                    CBL.Value = strSpOutdata(cintidx)
+                                If comboCell.Items.Contains(strSpOutdata(cintidx)) Then
+                                    comboCell.Value = strSpOutdata(cintidx)
                                 Else
-                                    CBL.Value = Nothing
+                                    comboCell.Value = Nothing
                                 End If
                             Else
                                 If evaluateRowShouldBeBlank AndAlso ColumnNameIsForEvaluatedValue(.Columns(cintidx + 3).Name) Then
@@ -1185,18 +1185,18 @@ L0:
     Private Sub SetSameNameVisibility(ByVal visible As Boolean, ByVal dataGridView As DataGridView)
         If visible = False Then
             With dataGridView
-                Dim T As String
-                Dim T2 As String
-                Dim i As Double
-                Dim j As Double
+                Dim fileName As String
+                Dim configName As String
+                Dim i As Integer
+                Dim j As Integer
                 For i = 1 To .RowCount - 2
                     If .Rows(i).Height > 0 Then
-                        T = .Rows(i).Cells(3).Value
-                        T = Trim(T)
-                        T2 = .Rows(i).Cells(5).Value
-                        T2 = Trim(T2)
+                        fileName = .Rows(i).Cells(3).Value
+                        fileName = Trim(fileName)
+                        configName = .Rows(i).Cells(5).Value
+                        configName = Trim(configName)
                         For j = i + 1 To .RowCount - 1
-                            If T = Trim(.Rows(j).Cells(3).Value) And T2 = Trim(.Rows(j).Cells(5).Value) Then
+                            If fileName = Trim(.Rows(j).Cells(3).Value) And configName = Trim(.Rows(j).Cells(5).Value) Then
                                 .Rows(j).Cells(0).Value = 0
                                 .Rows(j).Visible = False
                             End If
@@ -1206,7 +1206,7 @@ L0:
             End With
         Else
             With dataGridView
-                Dim i As Double
+                Dim i As Integer
                 For i = 1 To .RowCount - 1
                     .Rows(i).Visible = True
                 Next i
