@@ -169,15 +169,13 @@ Public Class MainForm
                 Dim propertyNamesArray = CType(swCustPropMgr.GetNames, String())
                 If propertyNamesArray IsNot Nothing Then
                     For Each propertyName In propertyNamesArray
-                        Dim lgRet1 = swCustPropMgr.Delete2(propertyName)
-                        Dim ok As Boolean = (lgRet1 <> swCustomInfoType_e.swCustomInfoUnknown)
+                        swCustPropMgr.Delete2(propertyName)
                     Next
                 End If
                 propertyNamesArray = CType(swCustPropMgrConf.GetNames, String())
                 If propertyNamesArray IsNot Nothing Then
                     For Each propertyName In propertyNamesArray
-                        Dim lgRet1 = swCustPropMgrConf.Delete2(propertyName)
-                        Dim ok As Boolean = (lgRet1 <> swCustomInfoType_e.swCustomInfoUnknown)
+                        swCustPropMgrConf.Delete2(propertyName)
                     Next
                 End If
             End If
@@ -207,9 +205,9 @@ Public Class MainForm
                 End If
                 If bFlgOK Then
                     If UCase(strSpINI_CompAtt(3)) = "C" Then
-                        lgRet = lgRet Or swCustPropMgrConf.Add3(CStr(strValue), swCustomInfoType_e.swCustomInfoText, targetCellValue, 1)
+                        lgRet = lgRet Or swCustPropMgrConf.Add3(strValue, swCustomInfoType_e.swCustomInfoText, targetCellValue, 1)
                     Else
-                        lgRet = lgRet Or swCustPropMgr.Add3(CStr(strValue), swCustomInfoType_e.swCustomInfoText, targetCellValue, 1)
+                        lgRet = lgRet Or swCustPropMgr.Add3(strValue, swCustomInfoType_e.swCustomInfoText, targetCellValue, 1)
                     End If
                     If Not pDoc.GetSaveFlag Then pDoc.SetSaveFlag()
                 End If
@@ -612,8 +610,8 @@ Public Class MainForm
     End Function
 
     Private Sub MainForm_Load(sender As Object, e As EventArgs) Handles MyBase.Load
-        DataGridViewMain.DefaultCellStyle.Font = New System.Drawing.Font("YU Gothic UI", 9.75!)
-        DataGridViewMain.ColumnHeadersDefaultCellStyle.Font = New System.Drawing.Font("YU Gothic UI", 9.75!)
+        DataGridViewMain.DefaultCellStyle.Font = New System.Drawing.Font("Yu Gothic UI", 9.75!)
+        DataGridViewMain.ColumnHeadersDefaultCellStyle.Font = New System.Drawing.Font("Yu Gothic UI", 9.75!)
     End Sub
 
     Private Function MatchDataGridViewValueByHeaderText(targetRow As DataGridViewRow, targetHeaderText As String, text As String) As Boolean

@@ -207,10 +207,10 @@ Public Class OptionDialog
             For i = 0 To G_DISPLAY_PROPERTY.Count - 1
                 If (Not IsNothing(G_DISPLAY_PROPERTY.Item(i))) Then
                     Dim sItem As String()
-                    sItem = Split(CStr(G_DISPLAY_PROPERTY.Item(i)), ",")
-                    Dim lvi As ListViewItem = New ListViewItem(CStr(sItem(1)))
+                    sItem = Split(G_DISPLAY_PROPERTY.Item(i), ",")
+                    Dim lvi As ListViewItem = New ListViewItem(sItem(1))
                     lvi.SubItems.Add(If(sItem(3) = "U", "ユーザ定義", "コンフィギュレーション"))
-                    lvi.SubItems.Add(CStr(sItem(5)))
+                    lvi.SubItems.Add(sItem(5))
                     lvi.SubItems.Add(If(CBool(sItem(6)), "○", "×"))
                     ListViewSpecificProperty.Items.Add(lvi)
                 End If

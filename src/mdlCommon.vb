@@ -18,7 +18,6 @@ Module mdlCommon
 
         Dim strIniRead As New String(vbNullChar, 512)
         Dim intIniLength As Short = 512
-        Dim key As String = strWkKey
         Dim result As String
 
         ' "ERR" is the lookup default, so a missing key reads as "ERR". A stored value of exactly
@@ -32,7 +31,7 @@ Module mdlCommon
 
         ' When key generation is off, the caller receives the literal "ERR" for a missing key.
         If result = "ERR" AndAlso shouldGenerateKeyIfBlank Then
-            fncWriteValueString(strWkKbn, key, defaultValue, strIniFileName)
+            fncWriteValueString(strWkKbn, strWkKey, defaultValue, strIniFileName)
             Return defaultValue
         Else
             Return result
@@ -53,8 +52,7 @@ Module mdlCommon
     End Function
 
     Public Sub fncWriteValueString(ByVal garSection As String, ByVal garKey As String, ByVal garValue As String, ByVal garFileName As String)
-        Dim lRetValue As Integer
-        lRetValue = WritePrivateProfileString(garSection, garKey, garValue, garFileName)
+        WritePrivateProfileString(garSection, garKey, garValue, garFileName)
     End Sub
 
     ' 2分割分類コード数カウント
@@ -69,10 +67,9 @@ Module mdlCommon
     End Function
 
     Function ColumnNameIsForEvaluatedValue(ByVal columnName As String) As Boolean
-        Dim colNm4EvalText = "⇒(評価値)"
         ' The name must end with the suffix and hold more than the suffix alone: "Mass⇒(評価値)" is
         ' true, "⇒(評価値)" is false.
-        Return Right(columnName, colNm4EvalText.Length) = colNm4EvalText And columnName <> colNm4EvalText
+        Return Right(columnName, EVALUATED_VALUE_COLUMN_NAME.Length) = EVALUATED_VALUE_COLUMN_NAME And columnName <> EVALUATED_VALUE_COLUMN_NAME
     End Function
 
     Private Function GetSpecificPropertyValuesAsList() As List(Of String)

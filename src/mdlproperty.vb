@@ -105,7 +105,7 @@ Module mdlproperty
             If CObj(SldDoc).GetLightWeightComponentCount > 0 Then
                 ' Declining leaves the tree unwalked, so only the top document appears.
                 If MsgBox("対象アセンブリはライトウェイト構成部品を含んでいます。解除して処理を続行しますか？", vbYesNo, "プロパティ編集登録ツール") = vbYes Then
-                    Dim lngRet As Long = CObj(SldDoc).ResolveAllLightWeightComponents(False)
+                    Call CObj(SldDoc).ResolveAllLightWeightComponents(False)
                     SetupCompChild(RootComponent, 1)
                 End If
             Else
@@ -169,7 +169,6 @@ Module mdlproperty
                 End If
             End If
         Next Cnt
-        SldDoc.GetPathName()
         'データを取得
         SldDoc2 = SldDoc
         ' Slot 0 is read with the active configuration's name. Each component is read with the
@@ -353,7 +352,6 @@ Module mdlproperty
         ' and a G_Comps entry before its own children are visited, so G_Comps(i) lines up with
         ' slot i + 1.
         Dim lastChildIndex As Integer
-        Dim jyogai(2) As String
         Dim vntComp2 As Object = Nothing
         Dim vntcomp As Object
 
@@ -599,7 +597,7 @@ L0:
         Feature = SldDoc2.FirstFeature
         ' Revisions from 16 on use GetTypeName2. The first two characters of RevisionNumber are
         ' read as the major number.
-        If CShort(Left(Ckit.swApplication.RevisionNumber(), 2)) >= CShort("16") Then
+        If CShort(Left(Ckit.swApplication.RevisionNumber(), 2)) >= 16 Then
             Type = Feature.GetTypeName2
         Else
             Type = Feature.GetTypeName
@@ -611,7 +609,7 @@ L0:
                 Exit Sub
             End If
 
-            If CShort(Left(Ckit.swApplication.RevisionNumber(), 2)) >= CShort("16") Then
+            If CShort(Left(Ckit.swApplication.RevisionNumber(), 2)) >= 16 Then
                 Type = Feature.GetTypeName2
             Else
                 Type = Feature.GetTypeName
@@ -654,14 +652,11 @@ L0:
 
         Dim Buff As String = ""
         Dim Buff2 As String
-        Dim UNDEF_TYPE_IDX As Int16
         Dim strSpOutdata() As String
         Dim strSpOutdata2() As String
 
         Dim swConfig As Configuration = Nothing
         Dim swModelDocExt As ModelDocExtension = Nothing
-
-        UNDEF_TYPE_IDX = 0
 
         G_NUMIDX = 0
         ' Every field, including the first, is prefixed with "??", so a row reads "??f0??f1...".
@@ -765,9 +760,6 @@ L0:
             End Select
         Next cnt1
 
-        G_NUMIDX = G_NUMIDX
-        G_UNIIDX = G_UNIIDX - UNDEF_TYPE_IDX
-
         ' Quantity merging runs only when some column is NUM and there is more than the top slot.
         ' This row's Unique field and level are compared with the rows read before it. On the
         ' first match subSetNum adds one to that row's count and blanks this row. Rows already
@@ -817,11 +809,6 @@ L0:
             ' A missing ini is created empty, so every setting then takes its default.
             If Not File.Exists(strINIPath) Then
                 ' ファイルが存在しない場合新規作成
-                Using fs As FileStream = File.Create(strINIPath)
-                    Dim sw As StreamWriter = New StreamWriter(fs, Encoding.Default)
-                    sw.Flush()
-                End Using
-                ' 初期データセット
                 File.WriteAllText(strINIPath, String.Empty)
             End If
             ' Slots 0–4 hold level, file name, folder, configuration and evaluated value; 0 hides
@@ -904,7 +891,7 @@ L0:
 
         '以下、コンボボックスの件追加　2015.12.15
         Dim dgAryComboCol() As Object
-        Dim dgComboCol As New DataGridViewComboBoxColumn
+        Dim dgComboCol As DataGridViewComboBoxColumn
 
         ' Any failing statement below is skipped and the build carries on.
         On Error Resume Next
@@ -998,9 +985,6 @@ L0:
                         dgAryComboCol(cnt1).ReadOnly = False
                         dgAryComboCol(cnt1).AutoComplete = False
                         dgAryComboCol(cnt1).Resizable = DataGridViewTriState.True
-                        Dim intSeek As Long
-                        intSeek = FreeFile()
-
                         Dim listLine As String
                         Dim swReader As New StreamReader(strFileComboName, New UTF8Encoding(False))
                         comboflag = False
