@@ -182,7 +182,7 @@ Public Class MainForm
 
 
             ' プロパティの追加
-            For entryIndex = 3 To UBound(mdlproperty.G_INI_COMPATT)
+            For entryIndex = FIXED_COLUMN_COUNT To UBound(mdlproperty.G_INI_COMPATT)
                 strSpINI_CompAtt = Split(mdlproperty.G_INI_COMPATT(entryIndex), ",")
                 bFlgOK = True
                 strValue = strSpINI_CompAtt(1)

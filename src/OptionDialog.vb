@@ -98,10 +98,10 @@ Public Class OptionDialog
             Next
             ' Only entries after the first three are treated as display properties. For example, 3
             ' initial entries plus 2 rows gives Count 5, lineNum 2, and two lines copied.
-            Dim lineNum As Integer = G_INI_COMPATT.Count - 3
+            Dim lineNum As Integer = G_INI_COMPATT.Count - FIXED_COLUMN_COUNT
             G_DISPLAY_PROPERTY.Clear()
             If (lineNum > 0) Then
-                For Each line As String In G_INI_COMPATT.Skip(3)
+                For Each line As String In G_INI_COMPATT.Skip(FIXED_COLUMN_COUNT)
                     G_DISPLAY_PROPERTY.Add(line)
                 Next
             End If

@@ -912,7 +912,7 @@ L0:
         ' Counts non-fixed, non-evaluated columns with a non-empty Unique field; each may become a
         ' pick-list column.
         For cntr = 0 To UBound(strSpTitleData)
-            If Trim(strUnique(cntr)) <> "" And cntr >= 3 Then
+            If Trim(strUnique(cntr)) <> "" And cntr >= FIXED_COLUMN_COUNT Then
                 If Not isEvaluatedValueColumn(cntr) Then
                     cnt1 = cnt1 + 1
                 End If
@@ -961,7 +961,7 @@ L0:
             '以下、コンボボックス機能追加　2015.12.15
             For cntr = 0 To UBound(strSpTitleData)
 
-                If Trim(strUnique(cntr)) <> "" And cntr >= 3 And Not isEvaluatedValueColumn(cntr) Then
+                If Trim(strUnique(cntr)) <> "" And cntr >= FIXED_COLUMN_COUNT And Not isEvaluatedValueColumn(cntr) Then
                     '一覧表から 追加
 
                     strFileComboName = strUnique(cntr)
