@@ -11,7 +11,6 @@ Namespace SolidWorks.Interop.swconst
     End Enum
 
     Public Enum swCustomInfoType_e
-        swCustomInfoUnknown = 0
         swCustomInfoText = 30
     End Enum
 
